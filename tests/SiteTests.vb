@@ -36,6 +36,7 @@ End Class
 Public Class SiteTests
     Implements IClassFixture(Of SiteFixture)
 
+    Private Shared ReadOnly RowClasses As String() = {"HeaderRow", "SelectedRow", "AlternatingRow", "Row", "PagerRow"}
     Private ReadOnly site As SiteFixture
 
     Public Sub New(site As SiteFixture)
@@ -48,8 +49,20 @@ Public Class SiteTests
         For Each style In {"background-color:White;", "border-color:#999999;", "border-width:1px;", "border-style:Solid;"}
             Assert.Contains(style, site.Page)
         Next
-        For Each row In {"HeaderRow", "SelectedRow", "AlternatingRow", "Row", "PagerRow"}
+        For Each row In RowClasses
             Assert.Contains("<tr class=""" & row & """>", site.Page)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ThemeLinksBothStyleSheetsInOrder()
+        Dim sheets = Regex.Matches(site.Page, "<link href=""([^""]+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray()
+        Assert.Equal({"App_Themes/Default/Common.css", "App_Themes/Default/SmartGridView.css"}, sheets)
+        Dim client As New WebClient()
+        client.DownloadString(New Uri(site.PageUri, sheets(0)))
+        Dim gridCss = client.DownloadString(New Uri(site.PageUri, sheets(1)))
+        For Each row In RowClasses
+            Assert.Matches("\." & row & "\s*\{", gridCss)
         Next
     End Sub
 End Class
