@@ -32,7 +32,7 @@ Public Class [Default]
     Protected Overrides ReadOnly Property AppRelativeTemplateSourceDirectory As String
         Get
             ' Relative URLs inside this theme resolve against this folder.
-            Return "/WebSite/App_Themes/Default/"
+            Return "~/App_Themes/Default/"
         End Get
     End Property
 
