@@ -20,11 +20,7 @@ Public Class [Default]
     <DebuggerNonUserCode()>
     Public Sub New()
         controlSkinTable = New HybridDictionary(1)
-        ' Upper bound 1 gives two slots, Common.css then the grid sheet.
-        Dim sheets(1) As String
-        sheets(0) = "~/App_Themes/Default/Common.css"
-        sheets(1) = "~/App_Themes/Default/SmartGridView.css"
-        linkedSheets = sheets
+        linkedSheets = New String() {"~/App_Themes/Default/Common.css", "~/App_Themes/Default/SmartGridView.css"}
         controlSkinTable(smartGridViewSkinKey) = New ControlSkin(GetType(YYControls.SmartGridView), New ControlSkinDelegate(AddressOf BuildSmartGridViewSkin))
         If Not initialized Then initialized = True
     End Sub
